@@ -118,13 +118,13 @@ Public Class Form1
             Status.Text = "Done downloading!"
             gameLocation = jbLocation & "\GameFiles\Versions\Just Business " & currentVersion & "\Just Business " & currentVersion & ".exe"
             ProgressBar.Value = 100
-            Me.cancelled = False
         Else
             Status.Text = "Download cancelled."
             ProgressBar.Value = 0
             downloadedLabel.Text = "0 bytes"
             My.Computer.FileSystem.DeleteFile(tempFileLocation)
         End If
+        Me.cancelled = False
 
         DownloadButton.Enabled = True
         cancelButton.Enabled = False
