@@ -22,4 +22,4 @@ cp run/game/Game.exe "run/zip/Just Business 1.2.0.exe"
 printf '<Version>\n  <Current>1.2.0</Current>\n</Version>\n' > run/zip/CurrentVersion.xml
 rm -f "www/JustBusiness/Just Business 1.2.0.zip"
 (cd run/zip && zip -q -0 "../../www/JustBusiness/Just Business 1.2.0.zip" *)
-nginx -p "$PWD/" -c nginx.conf
+[ -f run/nginx.pid ] && kill -0 "$(cat run/nginx.pid)" 2>/dev/null || nginx -p "$PWD/" -c nginx.conf
