@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts the stand-in download server (nginx.conf): makes a certificate for downloads.example that
-# Mono trusts, points the name at this machine, builds the stand-in game and its release zip.
+# Mono trusts (once a machine), points the name at this machine, builds the stand-in game and its release zip.
 # "server.sh stop" stops it.
 set -e
 cd "$(dirname "$0")"
@@ -9,11 +9,12 @@ if [ "$1" = stop ]; then
     exit 0
 fi
 mkdir -p run/zip
-if [ ! -f run/downloads.example.crt ]; then
-    openssl req -x509 -newkey rsa:2048 -nodes -days 365 -subj /CN=downloads.example \
-        -addext subjectAltName=DNS:downloads.example \
-        -keyout run/downloads.example.key -out run/downloads.example.crt 2>/dev/null
-    cp run/downloads.example.crt /usr/local/share/ca-certificates/
+key=/etc/ssl/private/downloads.example.key crt=/usr/local/share/ca-certificates/downloads.example.crt
+if [ ! -f $key ]; then
+    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj /CN=downloads.example \
+        -addext subjectAltName=DNS:downloads.example -keyout $key -out $crt 2>/dev/null
+    # Mono's store keeps an older certificate of the same name in place of the new one.
+    rm -f $(grep -l downloads.example /usr/share/.mono/certs/Trust/* /usr/share/.mono/new-certs/Trust/* 2>/dev/null)
     update-ca-certificates >/dev/null
 fi
 grep -q ' downloads.example$' /etc/hosts || printf '\n127.0.0.1 downloads.example\n' >> /etc/hosts
