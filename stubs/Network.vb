@@ -4,11 +4,11 @@
 Namespace My
 
     Partial Friend Class MyComputer
-        Private ReadOnly folderCreatingNetwork As New FolderCreatingNetwork
+        Private ReadOnly m_Network As New FolderCreatingNetwork
 
         Public Shadows ReadOnly Property Network As FolderCreatingNetwork
             Get
-                Return folderCreatingNetwork
+                Return m_Network
             End Get
         End Property
     End Class

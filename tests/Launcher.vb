@@ -12,9 +12,8 @@ Module Launcher
     ' The one UI thread of the tests: Mono's WindowsFormsSynchronizationContext hands every
     ' download event to the thread that made the first one.
     ReadOnly work As New BlockingCollection(Of Action)
-    ReadOnly ui As Thread = StartUi()
 
-    Function StartUi() As Thread
+    Sub New()
         Dim thread As New Thread(
             Sub()
                 ' As Application.Run does, so that the download's events come to this thread.
@@ -25,8 +24,7 @@ Module Launcher
             End Sub) With {.IsBackground = True}
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
-        Return thread
-    End Function
+    End Sub
 
     ' Runs a test on the UI thread with a new default Form1, started with no JustBusiness folder but
     ' the installed version given; the test begins at Status "Ready".
