@@ -45,8 +45,12 @@ Public Class Form1
     End Sub
 
     Function DownloadXml()
-        My.Computer.Network.DownloadFile(url, latestLocation)
-        Status.Text = "Ready"
+        Try
+            My.Computer.Network.DownloadFile(url, latestLocation)
+            Status.Text = "Ready"
+        Catch ex As Exception
+            Status.Text = "Couldn't download LatestVersion.xml"
+        End Try
         InitText()
     End Function
 

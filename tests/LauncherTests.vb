@@ -95,6 +95,24 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
+    Sub AVersionFileThatCannotBeFetchedLeavesTheLauncherRunning()
+        Run(Nothing,
+            Sub(form)
+                Dim served As String = Path.Combine(Environment.GetEnvironmentVariable("SERVED_FOLDER"), "JustBusinessVersionL1.1.0.xml")
+                File.Move(served, served & ".away")
+                Try
+                    form.RefreshNews.PerformClick()
+                    Assert.True(WaitFor(Function() Not form.Status.Text.StartsWith("Downloading")))
+                Finally
+                    File.Move(served & ".away", served)
+                End Try
+                Assert.Equal("Couldn't download LatestVersion.xml", form.Status.Text)
+                Assert.False(form.LatestXmlTimer.Enabled)
+                Assert.Equal("Latest: ", form.LatestVersionText.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
     Sub SomethingsBrokenAnsweredNoLeavesAllAsItIs()
         Run("1.1.0",
             Sub(form)
