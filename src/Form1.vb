@@ -72,7 +72,6 @@ Public Class Form1
                     End While
                     .Close()
                     .Dispose()
-                    .ReadEndElement()
                 End With
             End Using
         End If
@@ -93,7 +92,7 @@ Public Class Form1
         Dim Total As String
 
         'Downloaded
-        Dim Percentage As Double = (Received / TotalSize) * 100
+        Dim Percentage As Double = If(TotalSize > 0, (Received / TotalSize) * 100, 0)
         If Received >= 1048576 Then
             Current = (Received / 1048576).ToString("n2") & " MB"
         ElseIf Received >= 1024 Then
@@ -116,12 +115,17 @@ Public Class Form1
     End Sub
 
     Private Sub client_DownloadCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        'This event will be raised when the download is completed, be it Successful or Unsuccessful, **NO ERROR HANDLING HERE**
-        If Me.cancelled = False Then
+        'This event will be raised when the download is completed, be it Successful or Unsuccessful
+        If Me.cancelled = False And e.Error Is Nothing Then
             UnZip()
             Status.Text = "Done downloading!"
             gameLocation = jbLocation & "\GameFiles\Versions\Just Business " & currentVersion & "\Just Business " & currentVersion & ".exe"
             ProgressBar.Value = 100
+        ElseIf Me.cancelled = False Then
+            DownloadTimer.Stop()
+            Status.Text = "Download failed."
+            ProgressBar.Value = 0
+            downloadedLabel.Text = "0 bytes"
         Else
             Status.Text = "Download cancelled."
             ProgressBar.Value = 0
@@ -244,6 +248,9 @@ Public Class Form1
                 client.DownloadFileAsync(New Uri(gameUrl), "tempDownload.donotdeletethis")
             Catch ex As Exception
                 Console.WriteLine("client.DownloadFile(): " & ex.Message)
+                DownloadTimer.Stop()
+                Status.Text = "Download failed."
+                Exit Sub
             End Try
             DownloadButton.Enabled = False
             cancelButton.Enabled = True

@@ -69,6 +69,11 @@ Module Launcher
         Return Path.Combine(JustBusiness, "Version", "LatestVersion.xml")
     End Function
 
+    ' Writes the version file as the server sends it, with the game's Url given (none if Nothing).
+    Sub WriteLatestXml(url As String)
+        File.WriteAllText(LatestXml(), "<Version><Latest>1.2.0</Latest><News>News</News>" & If(url Is Nothing, "", "<Url>" & url & "</Url>") & "</Version>")
+    End Sub
+
     Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 30) As Boolean
         Dim deadline As Date = Now.AddSeconds(seconds)
         Do Until condition() OrElse Now > deadline

@@ -34,6 +34,38 @@ Public Class LauncherTests
             End Sub)
     End Sub
 
+    ' A server may send the zip with no length: what came still shows while it downloads.
+    <Fact>
+    Sub ADownloadOfUnknownSizeShowsWhatCame()
+        Run(Nothing,
+            Sub(form)
+                WriteLatestXml("https://downloads.example/unsized/JustBusiness/Just%20Business%201.2.0.zip")
+                form.DownloadButton.PerformClick()
+                Assert.True(WaitFor(Function() form.downloadedLabel.Text.Contains(" KB / ") OrElse form.DownloadButton.Enabled))
+                Assert.Equal("Downloading game, please wait...", form.Status.Text)
+                Assert.True(WaitFor(Function() form.DownloadButton.Enabled))
+                Assert.Equal("Done downloading!", form.Status.Text)
+            End Sub)
+    End Sub
+
+    ' A game download that can't start (the version file has no Url) or that fails installs nothing
+    ' and leaves the launcher usable.
+    <Theory>
+    <InlineData(Nothing)>
+    <InlineData("https://downloads.example/JustBusiness/missing.zip")>
+    Sub AFailedDownloadInstallsNothing(url As String)
+        Run(Nothing,
+            Sub(form)
+                WriteLatestXml(url)
+                Download(form)
+                Assert.Equal("Download failed.", form.Status.Text)
+                Assert.Equal("Game not installed.", form.UpToDate.Text)
+                Assert.Equal("Download 1.2.0", form.DownloadButton.Text)
+                Assert.False(form.DownloadTimer.Enabled)
+                Assert.True(form.BrokenButton.Enabled AndAlso form.Button1.Enabled AndAlso Not form.cancelButton.Enabled)
+            End Sub)
+    End Sub
+
     <Fact>
     Sub CancelStopsTheDownloadAndALaterOneInstalls()
         Run(Nothing,
