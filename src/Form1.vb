@@ -187,10 +187,10 @@ Public Class Form1
 
     Function SetInitText()
         latestVersion = GetXml(latestLocation, "Latest")
+        currentLocation = jbLocation & "\GameFiles\Versions\CurrentVersion.xml"
         currentVersion = GetXml(currentLocation, "Current")
         newsText = GetXml(latestLocation, "News")
         zipFileName = "Just Business " & latestVersion & ".zip"
-        currentLocation = jbLocation & "\GameFiles\Versions\CurrentVersion.xml"
         zipLocation = jbLocation & "\GameFiles\Zip files\" & zipFileName
         unzipLocation = jbLocation & "\GameFiles\Versions\Just Business " & latestVersion
         gameUrl = GetXml(latestLocation, "Url")
@@ -201,6 +201,7 @@ Public Class Form1
             DownloadButton.Text = playText
             UpToDate.Text = "Up to date."
         Else
+            gameIsDownloaded = False
             DownloadButton.Text = "Download " & latestVersion
             If My.Computer.FileSystem.FileExists(currentLocation) = True Then
                 UpToDate.Text = "Update found!"
