@@ -246,7 +246,7 @@ Public Class Form1
 
             Try
                 'Set the URI of the item to download, and the Name and Path of the local file (i.e. Where to store it, and what to call it)
-                client.DownloadFileAsync(New Uri(gameUrl), "tempDownload.donotdeletethis")
+                client.DownloadFileAsync(New Uri(gameUrl), tempFileLocation)
             Catch ex As Exception
                 Console.WriteLine("client.DownloadFile(): " & ex.Message)
                 DownloadTimer.Stop()
