@@ -65,7 +65,7 @@ Public Class Form1
                             'Find elements called name-parameter.
                             If XmlReader.Name = name Then
                                 'Read contents.
-                                GetXml = XmlReader.ReadInnerXml.ToString()
+                                GetXml = XmlReader.ReadInnerXml()
                                 Exit Function
                             End If
                         End If
@@ -86,8 +86,8 @@ Public Class Form1
 
     Private Sub client_ProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
         'Change the label to show downloading progress
-        Dim Received As Double = Double.Parse(e.BytesReceived.ToString())
-        Dim TotalSize As Double = Double.Parse(e.TotalBytesToReceive.ToString())
+        Dim Received As Double = e.BytesReceived
+        Dim TotalSize As Double = e.TotalBytesToReceive
         Dim Current As String
         Dim Total As String
 
@@ -110,7 +110,7 @@ Public Class Form1
             Total = TotalSize & " bytes"
         End If
 
-        ProgressBar.Value = Integer.Parse(Math.Truncate(Percentage).ToString())
+        ProgressBar.Value = CInt(Math.Truncate(Percentage))
         downloadedLabel.Text = Current & " / " & Total
     End Sub
 
@@ -148,10 +148,8 @@ Public Class Form1
 
     Function UnZip()
         My.Computer.FileSystem.MoveFile(tempFileLocation, zipLocation)
-        Dim filen As String = zipLocation 'ZIP fil 
-        Dim minMapp As String = unzipLocation ' Extrahera till mappen 
         If My.Computer.FileSystem.DirectoryExists(unzipLocation) = False Then ' Om mappen inte existerar 
-            ZipFile.ExtractToDirectory(filen, minMapp) ' Unzippa filen 'Just Business .zip to 'unzipLocation'
+            ZipFile.ExtractToDirectory(zipLocation, unzipLocation) ' Unzippa filen 'Just Business .zip to 'unzipLocation'
             Dim pathCurVer = unzipLocation & "\CurrentVersion.xml"
             If My.Computer.FileSystem.FileExists(currentLocation) = True Then
                 My.Computer.FileSystem.DeleteFile(currentLocation)
