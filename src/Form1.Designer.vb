@@ -28,12 +28,12 @@ Partial Class Form1
         Me.StatusLabel = New System.Windows.Forms.Label()
         Me.Status = New System.Windows.Forms.Label()
         Me.NewsBox = New System.Windows.Forms.TextBox()
-        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
+        Me.LeaveOpenCheckBox = New System.Windows.Forms.CheckBox()
         Me.OpenNews = New System.Windows.Forms.Button()
         Me.LatestVersionText = New System.Windows.Forms.Label()
         Me.BrokenButton = New System.Windows.Forms.Button()
         Me.DownloadTimer = New System.Windows.Forms.Timer(Me.components)
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.QuitButton = New System.Windows.Forms.Button()
         Me.RefreshNews = New System.Windows.Forms.Button()
         Me.LatestXmlTimer = New System.Windows.Forms.Timer(Me.components)
         Me.UpToDate = New System.Windows.Forms.Label()
@@ -90,15 +90,15 @@ Partial Class Form1
         Me.NewsBox.Size = New System.Drawing.Size(255, 113)
         Me.NewsBox.TabIndex = 25
         '
-        'CheckBox1
+        'LeaveOpenCheckBox
         '
-        Me.CheckBox1.AutoSize = true
-        Me.CheckBox1.Location = New System.Drawing.Point(277, 165)
-        Me.CheckBox1.Name = "CheckBox1"
-        Me.CheckBox1.Size = New System.Drawing.Size(127, 17)
-        Me.CheckBox1.TabIndex = 4
-        Me.CheckBox1.Text = "Leave launcher open"
-        Me.CheckBox1.UseVisualStyleBackColor = true
+        Me.LeaveOpenCheckBox.AutoSize = true
+        Me.LeaveOpenCheckBox.Location = New System.Drawing.Point(277, 165)
+        Me.LeaveOpenCheckBox.Name = "LeaveOpenCheckBox"
+        Me.LeaveOpenCheckBox.Size = New System.Drawing.Size(127, 17)
+        Me.LeaveOpenCheckBox.TabIndex = 4
+        Me.LeaveOpenCheckBox.Text = "Leave launcher open"
+        Me.LeaveOpenCheckBox.UseVisualStyleBackColor = true
         '
         'OpenNews
         '
@@ -130,14 +130,14 @@ Partial Class Form1
         'DownloadTimer
         '
         '
-        'Button1
+        'QuitButton
         '
-        Me.Button1.Location = New System.Drawing.Point(473, 161)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(59, 23)
-        Me.Button1.TabIndex = 7
-        Me.Button1.Text = "Quit"
-        Me.Button1.UseVisualStyleBackColor = true
+        Me.QuitButton.Location = New System.Drawing.Point(473, 161)
+        Me.QuitButton.Name = "QuitButton"
+        Me.QuitButton.Size = New System.Drawing.Size(59, 23)
+        Me.QuitButton.TabIndex = 7
+        Me.QuitButton.Text = "Quit"
+        Me.QuitButton.UseVisualStyleBackColor = true
         '
         'RefreshNews
         '
@@ -210,10 +210,10 @@ Partial Class Form1
         Me.Controls.Add(Me.ProgressBar)
         Me.Controls.Add(Me.UpToDate)
         Me.Controls.Add(Me.RefreshNews)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.QuitButton)
         Me.Controls.Add(Me.BrokenButton)
         Me.Controls.Add(Me.OpenNews)
-        Me.Controls.Add(Me.CheckBox1)
+        Me.Controls.Add(Me.LeaveOpenCheckBox)
         Me.Controls.Add(Me.NewsBox)
         Me.Controls.Add(Me.Status)
         Me.Controls.Add(Me.StatusLabel)
@@ -235,12 +235,12 @@ End Sub
     Friend WithEvents StatusLabel As System.Windows.Forms.Label
     Friend WithEvents Status As System.Windows.Forms.Label
     Friend WithEvents NewsBox As System.Windows.Forms.TextBox
-    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents LeaveOpenCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents OpenNews As System.Windows.Forms.Button
     Friend WithEvents LatestVersionText As System.Windows.Forms.Label
     Friend WithEvents BrokenButton As System.Windows.Forms.Button
     Friend WithEvents DownloadTimer As System.Windows.Forms.Timer
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents QuitButton As System.Windows.Forms.Button
     Friend WithEvents RefreshNews As System.Windows.Forms.Button
     Friend WithEvents LatestXmlTimer As System.Windows.Forms.Timer
     Friend WithEvents UpToDate As System.Windows.Forms.Label

@@ -137,7 +137,7 @@ Public Class Form1
         DownloadButton.Enabled = True
         cancelButton.Enabled = False
         BrokenButton.Enabled = True
-        Button1.Enabled = True
+        QuitButton.Enabled = True
 
         InitText()
     End Sub
@@ -220,7 +220,7 @@ Public Class Form1
         If gameIsDownloaded = True Then
             Try
                 Process.Start(gameLocation)
-                If CheckBox1.Checked = False Then
+                If LeaveOpenCheckBox.Checked = False Then
                     Application.Exit()
                 End If
             Catch ex As Exception
@@ -254,7 +254,7 @@ Public Class Form1
             DownloadButton.Enabled = False
             cancelButton.Enabled = True
             BrokenButton.Enabled = False
-            Button1.Enabled = False
+            QuitButton.Enabled = False
         End If
     End Sub
 
@@ -287,7 +287,7 @@ Public Class Form1
         DoDownload()
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub QuitButton_Click(sender As Object, e As EventArgs) Handles QuitButton.Click
         Application.Exit()
     End Sub
 

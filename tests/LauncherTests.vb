@@ -62,7 +62,7 @@ Public Class LauncherTests
                 Assert.Equal("Game not installed.", form.UpToDate.Text)
                 Assert.Equal("Download 1.2.0", form.DownloadButton.Text)
                 Assert.False(form.DownloadTimer.Enabled)
-                Assert.True(form.BrokenButton.Enabled AndAlso form.Button1.Enabled AndAlso Not form.cancelButton.Enabled)
+                Assert.True(form.BrokenButton.Enabled AndAlso form.QuitButton.Enabled AndAlso Not form.cancelButton.Enabled)
             End Sub)
     End Sub
 
@@ -90,7 +90,7 @@ Public Class LauncherTests
         Run(Nothing,
             Sub(form)
                 Download(form)
-                form.CheckBox1.Checked = True
+                form.LeaveOpenCheckBox.Checked = True
                 Dim ran As String = Path.Combine(VersionFolder(Served), "ran.txt")
                 Assert.False(Answering("OK", Sub() form.DownloadButton.PerformClick()))
                 Assert.True(WaitFor(Function() File.Exists(ran)), "the game never ran")
@@ -159,7 +159,7 @@ Public Class LauncherTests
     Sub QuitClosesTheLauncher()
         Run(Nothing,
             Sub(form)
-                form.Button1.PerformClick()
+                form.QuitButton.PerformClick()
                 Assert.True(WaitFor(Function() Not form.Visible))
             End Sub)
     End Sub
